@@ -106,7 +106,7 @@ Public Class frmoption
         End If
     End Sub
 
-    Private Sub chkdisable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkdisable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkdisable.CheckedChanged
         Dim previc As Boolean
         previc = chkdisable.Checked
         If IsAdmin() = True Then
@@ -119,7 +119,7 @@ Public Class frmoption
 
     End Sub
 
-    Private Sub chkreadonly_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkreadonly_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkreadonly.CheckedChanged
         Dim previc As Boolean
         previc = chkreadonly.Checked
         If IsAdmin() = True Then

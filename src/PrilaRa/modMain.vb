@@ -1301,6 +1301,31 @@ L0:
         Dim r As IntPtr
         Return ic.ToBitmap.GetThumbnailImage(16, 16, cbk, r)
     End Function
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)> _
+    Private Structure SHFILEINFO
+        Public hIcon As IntPtr
+        Public iIcon As Integer
+        Public dwAttributes As Integer
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=260)> Public szDisplayName As String
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
+    End Structure
+    Private Const SHGFI_SMALLICON As Integer = &H1
+    Private Const SHGFI_USEFILEATTRIBUTES As Integer = &H10
+    Private Const SHGFI_ICON As Integer = &H100
+    Private Const FILE_ATTRIBUTE_NORMAL As Integer = &H80
+    Private Declare Auto Function SHGetFileInfo Lib "shell32" (ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Integer
+    ''' <summary>
+    ''' The small icon Windows shows for files of the extension (".txt"); no such file has to exist.
+    ''' </summary>
+    Public Function AssocIcon(ByVal ext As String) As Bitmap
+        Dim shinfo As New SHFILEINFO
+        Dim cbk As Bitmap.GetThumbnailImageAbort
+        Dim r As IntPtr
+        SHGetFileInfo(ext, FILE_ATTRIBUTE_NORMAL, shinfo, Marshal.SizeOf(shinfo), SHGFI_ICON Or SHGFI_SMALLICON Or SHGFI_USEFILEATTRIBUTES)
+        AssocIcon = Icon.FromHandle(shinfo.hIcon).ToBitmap.GetThumbnailImage(16, 16, cbk, r)
+        DestroyIcon(shinfo.hIcon)
+    End Function
     Public Sub AnalyzeFile(ByVal iPath As String, ByRef iFiles As Collection)
         Dim lpath, lext, fName, pathName, fNfile As String
         lpath = Left(iPath, 3)

@@ -31,6 +31,22 @@ Module modapi
         FileSystem = fsNameBuffer.ToString
     End Function
 
+    Private Declare Function SetProcessWorkingSetSize Lib "kernel32" (ByVal hProcess As IntPtr, ByVal dwMinimumWorkingSetSize As IntPtr, ByVal dwMaximumWorkingSetSize As IntPtr) As Integer
+
+    ''' <summary>
+    ''' Collects what the program no longer holds, then asks Windows to trim the working set; -1 for
+    ''' both sizes trims it as far as it goes.
+    ''' </summary>
+    Public Sub ManageMemory()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Try
+            SetProcessWorkingSetSize(Process.GetCurrentProcess.Handle, New IntPtr(-1), New IntPtr(-1))
+        Catch
+            Console.WriteLine("Could not trim the working set: " & Err.Description)
+        End Try
+    End Sub
+
     Public Sub ShellAndWait(ByVal ProcessPath As String, Optional ByVal args As String = "")
 
         Dim myProcess As New Process()

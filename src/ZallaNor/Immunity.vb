@@ -33,10 +33,10 @@ Module Immunity
         If Not ValidSigFile(Dl & "autorun.inf\SIG.frz") Then
             Ch = MsgBox("The SIG file has been modified." & vbCrLf & "Ralmerex may not be able to DE-Immunize it" & vbCrLf & "Do you still want to give a try?" & vbCrLf & "Success isn't guranteed", MsgBoxStyle.Exclamation + vbYesNo)
             If Ch = MsgBoxResult.Yes Then
-                DeleteImmunity(Dl)
+                Return DeleteImmunity(Dl)
             End If
         Else
-            DeleteImmunity(Dl)
+            Return DeleteImmunity(Dl)
         End If
 
     End Function

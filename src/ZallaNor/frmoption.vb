@@ -81,7 +81,7 @@ Public Class frmoption
         End If
     End Sub
 
-    Private Sub chkdisable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkdisable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkdisable.CheckedChanged
         Dim chk As Boolean = chkdisable.Checked
         If IsAdmin() = True Then
             EnableUSB(chkdisable.Checked = False)

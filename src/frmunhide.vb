@@ -1,4 +1,3 @@
-Namespace ZallaNor
 Public Class frmunhide
     ''' <summary>
     ''' Shared by ListData and cmdunhide_Click as a scratch reference to the row being added or
@@ -94,4 +93,3 @@ Public Class frmunhide
         End If
     End Sub
 End Class
-End Namespace

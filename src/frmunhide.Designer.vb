@@ -1,4 +1,3 @@
-Namespace ZallaNor
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmunhide
     Inherits System.Windows.Forms.Form
@@ -129,4 +128,3 @@ Partial Class frmunhide
     Friend WithEvents cmdunhide As System.Windows.Forms.Button
     Friend WithEvents cmdcancel As System.Windows.Forms.Button
 End Class
-End Namespace

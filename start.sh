@@ -1,0 +1,37 @@
+#!/usr/bin/env bash
+# Builds and starts one of the two programs under Mono with the Windows stand-in from stubs/:
+#   ./start.sh PrilaRa    or    ./start.sh ZallaNor
+set -e
+cd "$(dirname "$0")"
+case "$1" in
+    PrilaRa) proj=src/App.vbproj; out=src/bin/Release/net48 ;;
+    ZallaNor) proj=src/ZallaNor/ZallaNor.vbproj; out=src/ZallaNor/bin/Release/net48 ;;
+    *) echo "usage: $0 PrilaRa|ZallaNor" >&2; exit 2 ;;
+esac
+dotnet build -c Release -nologo -v q -clp:ErrorsOnly "$proj"
+source stubs/windows.sh
+if [ "$1" = PrilaRa ]; then
+    # Off Windows, Environment.SystemDirectory is empty and PrilaRa can't choose its log and crash
+    # folders itself: they are set in the user settings Mono keeps for PrilaRa.exe.
+    mkdir -p "$WIN_ROOT/log"
+    conf="$HOME/.local/share/PrilaRa/PrilaRa.exe_Url_$(printf 'file://%s' "$PWD/$out/PrilaRa.exe" | sha1sum | cut -c1-40)"
+    mkdir -p "$conf"
+    cat > "$conf/user.config" <<CONFIG
+<?xml version="1.0" encoding="utf-8"?>
+<configuration>
+  <configSections>
+    <sectionGroup name="userSettings" type="System.Configuration.UserSettingsGroup, System, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089">
+      <section name="My.MySettings" type="System.Configuration.ClientSettingsSection, System, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089" requirePermission="false" />
+    </sectionGroup>
+  </configSections>
+  <userSettings>
+    <My.MySettings>
+      <setting name="LogPath" serializeAs="String"><value>$WIN_ROOT/log</value></setting>
+      <setting name="CrashPath" serializeAs="String"><value>$WIN_ROOT/log</value></setting>
+    </My.MySettings>
+  </userSettings>
+</configuration>
+CONFIG
+fi
+echo "This run's registry, settings and logs: $WIN_ROOT"
+exec mono "$out/$1.exe"

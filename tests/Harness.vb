@@ -1,0 +1,65 @@
+Imports System.Reflection
+Imports System.Security.Principal
+Imports System.Threading
+
+<Assembly: Apartment(ApartmentState.STA)>
+
+''' <summary>
+''' Built into both test projects: My, frmmain and the modules are those of the program under test.
+''' </summary>
+Public Module Harness
+    Private mainForm As Form
+
+    ''' <summary>
+    ''' Starts the program once for the whole run as Visual Basic's application framework does:
+    ''' My.Application makes its main form in OnCreateMainForm and shows it. The account stands in
+    ''' for an administrator's, so the first run turns the autorun policy off instead of asking.
+    ''' </summary>
+    Public Function StartProgram() As Form
+        If mainForm Is Nothing Then
+            Dim app As Object = My.Application
+            Thread.CurrentPrincipal = New GenericPrincipal(New GenericIdentity("tester"), New String() {"Administrators"})
+            Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+            app.GetType.GetMethod("OnCreateMainForm", flags).Invoke(app, Nothing)
+            mainForm = app.GetType.GetProperty("MainForm", flags).GetValue(app, Nothing)
+            mainForm.Show()
+            Application.DoEvents()
+        End If
+        Return mainForm
+    End Function
+
+    ''' <summary>
+    ''' Raises one of a component's own events (a tray click, a timer tick) as Windows Forms does.
+    ''' </summary>
+    Public Sub Raise(ByVal source As Object, ByVal onEvent As String, ByVal e As EventArgs)
+        source.GetType.GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(source, New Object() {e})
+    End Sub
+
+    ''' <summary>
+    ''' Closes the main form after the run, as the program ends; left open, Mono can't unload the tests.
+    ''' </summary>
+    Public Sub CloseProgram()
+        If mainForm IsNot Nothing Then mainForm.Close()
+    End Sub
+
+    Public Function NewFolder() As String
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath, IO.Path.GetRandomFileName)
+        IO.Directory.CreateDirectory(path)
+        Return path
+    End Function
+
+    ''' <summary>
+    ''' Hands a WM_DEVICECHANGE to the window as Windows would, through Mono's own message call.
+    ''' </summary>
+    Public Sub SendDeviceChange(ByVal hwnd As IntPtr, ByVal wParam As Integer)
+        Dim xplat As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
+        Dim send As MethodInfo = xplat.GetMethod("SendMessage", BindingFlags.NonPublic Or BindingFlags.Static, Nothing, New Type() {GetType(IntPtr), xplat.Assembly.GetType("System.Windows.Forms.Msg"), GetType(IntPtr), GetType(IntPtr)}, Nothing)
+        send.Invoke(Nothing, New Object() {hwnd, &H219, New IntPtr(wParam), IntPtr.Zero})
+    End Sub
+End Module
+
+<SetUpFixture()> Public Class ProgramRun
+    <OneTimeTearDown()> Public Sub EndProgram()
+        CloseProgram()
+    End Sub
+End Class

@@ -1,0 +1,39 @@
+''' <summary>
+''' Rules the scan rests on. A drive is "E:\": off Windows "E:\x" names a file in the current
+''' folder, so each test works in a folder of its own.
+''' </summary>
+Public Class ScanRuleTests
+    Private home As String
+
+    <SetUp()> Public Sub EnterDrive()
+        home = Environment.CurrentDirectory
+        Environment.CurrentDirectory = NewFolder()
+    End Sub
+
+    <TearDown()> Public Sub LeaveDrive()
+        Environment.CurrentDirectory = home
+    End Sub
+
+    <TestCase("[autorun]|open=first.exe|shell=second.exe", "E:\first.exe")>
+    <TestCase("[autorun]|open=|shell\open\command=bin\run.exe", "E:bin\run.exe")>
+    <TestCase("[AutoRun]| SHELL\Open\Command =  \bin\run.exe  ", "E:\bin\run.exe")>
+    <TestCase("[other]|open=run.exe|[autorun]|label=Stick", "")>
+    Public Sub LocateBinaryTakesFirstKeyInItsOrder(ByVal autorun As String, ByVal binary As String)
+        IO.File.WriteAllText("E:\autorun.inf", autorun.Replace("|", vbCrLf))
+        Assert.AreEqual(binary, LocateBinary("E:\autorun.inf"))
+    End Sub
+
+    <Test()> Public Sub FileExceptedNeedsNameHashAndSize()
+        IO.File.WriteAllText("E:\tool.exe", "tool")
+        IO.File.WriteAllBytes("E:\big.exe", New Byte(1100000) {})
+        My.Settings.MaxFileSize = 1
+        My.Settings.FileException.Clear()
+        My.Settings.FileException.Add("TOOL.EXE|" & GetMD5("E:\tool.exe").ToUpper)
+        My.Settings.FileException.Add("big.exe|" & GetMD5("E:\big.exe"))
+        Assert.IsTrue(FileExcepted("E:\tool.exe"))
+        Assert.IsFalse(FileExcepted("E:\big.exe"))
+        My.Settings.FileException(0) = "tool.exe|" & New String("0"c, 32)
+        Assert.IsFalse(FileExcepted("E:\tool.exe"))
+        My.Settings.FileException.Clear()
+    End Sub
+End Class
