@@ -10,6 +10,10 @@ case "$1" in
 esac
 dotnet build -c Release -nologo -v q -clp:ErrorsOnly "$proj"
 source stubs/windows.sh
+# On a display of its own a system tray shows the icon, where trayer is installed.
+if [ -n "$WIN_OWN_DISPLAY" ] && command -v trayer >/dev/null; then
+    trayer --edge top --align right --widthtype pixel --width 120 --heighttype pixel --height 24 >/dev/null 2>&1 &
+fi
 if [ "$1" = PrilaRa ]; then
     # Off Windows, Environment.SystemDirectory is empty and PrilaRa can't choose its log and crash
     # folders itself: they are set in the user settings Mono keeps for PrilaRa.exe.

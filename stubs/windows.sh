@@ -1,7 +1,6 @@
 # Stand-in for what Windows gives the programs, for one run under Mono (source it from the repository's root):
 # a registry of its own seeded from stubs/registry (HKLM in $MONO_REGISTRY_PATH, HKCU in $HOME/.mono/registry),
-# a home of its own for the user's settings, and a display (Xvfb and, where installed, trayer when
-# DISPLAY is unset).
+# a home of its own for the user's settings, and a display (Xvfb when DISPLAY is unset).
 WIN_ROOT=$(mktemp -d /tmp/security-run.XXXXXX)
 mkdir -p "$WIN_ROOT/machine" "$WIN_ROOT/home/.mono/registry"
 cp -r stubs/registry/LocalMachine "$WIN_ROOT/machine/"
@@ -11,5 +10,5 @@ if [ -z "$DISPLAY" ]; then
     Xvfb :77 -screen 0 1024x768x24 >/dev/null 2>&1 &
     export DISPLAY=:77
     sleep 1
-    command -v trayer >/dev/null && { trayer --edge top --align right --widthtype pixel --width 120 --heighttype pixel --height 24 >/dev/null 2>&1 & }
+    WIN_OWN_DISPLAY=1
 fi

@@ -35,13 +35,6 @@ Public Module Harness
         source.GetType.GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(source, New Object() {e})
     End Sub
 
-    ''' <summary>
-    ''' Closes the main form after the run, as the program ends; left open, Mono can't unload the tests.
-    ''' </summary>
-    Public Sub CloseProgram()
-        If mainForm IsNot Nothing Then mainForm.Close()
-    End Sub
-
     Public Function NewFolder() As String
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath, IO.Path.GetRandomFileName)
         IO.Directory.CreateDirectory(path)
@@ -57,9 +50,3 @@ Public Module Harness
         send.Invoke(Nothing, New Object() {hwnd, &H219, New IntPtr(wParam), IntPtr.Zero})
     End Sub
 End Module
-
-<SetUpFixture()> Public Class ProgramRun
-    <OneTimeTearDown()> Public Sub EndProgram()
-        CloseProgram()
-    End Sub
-End Class
