@@ -10,6 +10,7 @@ case "$1" in
 esac
 dotnet build -c Release -nologo -v q -clp:ErrorsOnly "$proj"
 source stubs/windows.sh
+trap 'kill $(jobs -p) 2>/dev/null' EXIT
 # On a display of its own a system tray shows the icon, where trayer is installed.
 if [ -n "$WIN_OWN_DISPLAY" ] && command -v trayer >/dev/null; then
     trayer --edge top --align right --widthtype pixel --width 120 --heighttype pixel --height 24 >/dev/null 2>&1 &
@@ -37,5 +38,5 @@ if [ "$1" = PrilaRa ]; then
 </configuration>
 CONFIG
 fi
-echo "This run's registry, settings and logs: $WIN_ROOT"
-exec mono "$out/$1.exe"
+echo "This run's registry, settings and logs: $WIN_ROOT; display $DISPLAY"
+mono "$out/$1.exe"

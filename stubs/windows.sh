@@ -7,8 +7,8 @@ cp -r stubs/registry/LocalMachine "$WIN_ROOT/machine/"
 cp -r stubs/registry/CurrentUser "$WIN_ROOT/home/.mono/registry/"
 export HOME="$WIN_ROOT/home" MONO_REGISTRY_PATH="$WIN_ROOT/machine"
 if [ -z "$DISPLAY" ]; then
-    Xvfb :77 -screen 0 1024x768x24 >/dev/null 2>&1 &
-    export DISPLAY=:77
-    sleep 1
+    Xvfb -displayfd 3 -screen 0 1024x768x24 3>"$WIN_ROOT/display" >/dev/null 2>&1 &
     WIN_OWN_DISPLAY=1
+    while [ ! -s "$WIN_ROOT/display" ]; do sleep 0.1; done
+    export DISPLAY=":$(cat "$WIN_ROOT/display")"
 fi
