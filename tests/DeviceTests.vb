@@ -7,19 +7,18 @@ Public Class DeviceTests
     ''' </summary>
     <Test()> Public Sub RemovalReleasesDriveThatIsGone()
         Dim main As frmmain = StartProgram()
-        Dim home As String = Environment.CurrentDirectory
-        Environment.CurrentDirectory = NewFolder()
-        Try
-            IO.Directory.CreateDirectory("kk")
-            xDrive.Add("kk/", "k")
-            xDrive.Add("gg/", "g")
-            SendDeviceChange(main.Handle, &H8004)
-            Assert.IsFalse(xDrive.Contains("g"))
-            Assert.IsTrue(xDrive.Contains("k"))
-        Finally
-            xDrive.Clear()
-            Environment.CurrentDirectory = home
-        End Try
+        InNewFolder(Sub()
+            Try
+                IO.Directory.CreateDirectory("kk")
+                xDrive.Add("kk/", "k")
+                xDrive.Add("gg/", "g")
+                SendDeviceChange(main.Handle, &H8004)
+                Assert.IsFalse(xDrive.Contains("g"))
+                Assert.IsTrue(xDrive.Contains("k"))
+            Finally
+                xDrive.Clear()
+            End Try
+        End Sub)
     End Sub
 
     <Test()> Public Sub DeviceNotificationFollowsItsMenu()

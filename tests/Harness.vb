@@ -35,6 +35,19 @@ Public Module Harness
         source.GetType.GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(source, New Object() {e})
     End Sub
 
+    ''' <summary>
+    ''' Runs a test's body in a new current folder, where a relative drive root ("ab/") lives.
+    ''' </summary>
+    Public Sub InNewFolder(ByVal body As Action)
+        Dim home As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = NewFolder()
+        Try
+            body()
+        Finally
+            Environment.CurrentDirectory = home
+        End Try
+    End Sub
+
     Public Function NewFolder() As String
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath, IO.Path.GetRandomFileName)
         IO.Directory.CreateDirectory(path)

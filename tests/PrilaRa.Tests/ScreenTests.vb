@@ -23,9 +23,7 @@ Public Class ScreenTests
     ''' </summary>
     <Test()> Public Sub VaccinateShowsWhetherDriveIsImmunized()
         Dim main As frmmain = StartProgram()
-        Dim home As String = Environment.CurrentDirectory
-        Environment.CurrentDirectory = NewFolder()
-        Try
+        InNewFolder(Sub()
             IO.Directory.CreateDirectory("ab")
             main.VaccinateDrivesToolStripMenuItem.PerformClick()
             Dim f As frmimmune = My.Forms.frmimmune
@@ -35,9 +33,7 @@ Public Class ScreenTests
             f.cbodrv.SelectedIndex = f.cbodrv.Items.Add("ab/")
             Assert.AreEqual("Status: Immunized", f.lblstatus.Text)
             f.cmdcancel.PerformClick()
-        Finally
-            Environment.CurrentDirectory = home
-        End Try
+        End Sub)
     End Sub
 
     <Test()> Public Sub AboutShowsTheProgram()

@@ -8,9 +8,7 @@ Public Class ScreenTests
     ''' </summary>
     <Test()> Public Sub VaccinateShowsWhetherDriveIsImmunized()
         Dim main As frmmain = StartProgram()
-        Dim home As String = Environment.CurrentDirectory
-        Environment.CurrentDirectory = NewFolder()
-        Try
+        InNewFolder(Sub()
             IO.Directory.CreateDirectory("ab/autorun.inf")
             main.VaccinateDrivesToolStripMenuItem.PerformClick()
             Dim f As frmimmune = My.Forms.frmimmune
@@ -20,9 +18,7 @@ Public Class ScreenTests
             f.cbodrv.SelectedIndex = f.cbodrv.Items.Add("ab/")
             Assert.AreEqual("Status: Immunized", f.lblstatus.Text)
             f.cmdcancel.PerformClick()
-        Finally
-            Environment.CurrentDirectory = home
-        End Try
+        End Sub)
     End Sub
 
     ''' <summary>
@@ -30,17 +26,13 @@ Public Class ScreenTests
     ''' off Windows "ab/autorun.inf\x" names a file beside the autorun.inf folder.
     ''' </summary>
     <Test()> Public Sub RemovingImmunityReportsSuccess()
-        Dim home As String = Environment.CurrentDirectory
-        Environment.CurrentDirectory = NewFolder()
-        Try
+        InNewFolder(Sub()
             IO.Directory.CreateDirectory("ab/autorun.inf")
             IO.Directory.CreateDirectory("ab/autorun.inf\DNA_Dir")
             IO.File.WriteAllText("ab/autorun.inf\SIG.frz", CreateRandomSequence)
             Assert.IsTrue(Immunity.CancelImmunization("ab/"))
             Assert.IsFalse(IO.Directory.Exists("ab/autorun.inf"))
-        Finally
-            Environment.CurrentDirectory = home
-        End Try
+        End Sub)
     End Sub
 
     ''' <summary>
