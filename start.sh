@@ -18,10 +18,11 @@ fi
 if [ "$1" = PrilaRa ]; then
     # Off Windows, Environment.SystemDirectory is empty and PrilaRa can't choose its log and crash
     # folders itself: they are set in the user settings Mono keeps for PrilaRa.exe.
+    # Written once: a folder used again (WIN_ROOT) keeps the settings PrilaRa saved there.
     mkdir -p "$WIN_ROOT/log"
     conf="$HOME/.local/share/PrilaRa/PrilaRa.exe_Url_$(printf 'file://%s' "$PWD/$out/PrilaRa.exe" | sha1sum | cut -c1-40)"
     mkdir -p "$conf"
-    cat > "$conf/user.config" <<CONFIG
+    [ -e "$conf/user.config" ] || cat > "$conf/user.config" <<CONFIG
 <?xml version="1.0" encoding="utf-8"?>
 <configuration>
   <configSections>
@@ -39,4 +40,8 @@ if [ "$1" = PrilaRa ]; then
 CONFIG
 fi
 echo "This run's registry, settings and logs: $WIN_ROOT; display $DISPLAY"
-mono "$out/$1.exe"
+# Mono lists other Mono processes under their runtime file's name: started through a copy named after
+# the program, a running copy is found by the next start ("... is already running!"). Copied once, as
+# a running copy's file can't be overwritten.
+[ -e "$WIN_ROOT/$1" ] || cp "$(readlink -f "$(command -v mono)")" "$WIN_ROOT/$1"
+"$WIN_ROOT/$1" "$out/$1.exe"

@@ -10,7 +10,8 @@ unset DISPLAY
 trap 'kill $(jobs -p) 2>/dev/null' EXIT
 status=0
 for program in PrilaRa ZallaNor; do
-    # Each program's tests start from the seeded registry and an empty home.
+    # Each program's tests start from the seeded registry and an empty home, in a new folder.
+    unset WIN_ROOT
     source stubs/windows.sh
     mono "$packages/nunit.consolerunner/3.16.3/tools/nunit3-console.exe" --noresult --timeout=60000 "tests/$program.Tests/bin/Release/net48/$program.Tests.dll" || status=1
 done

@@ -55,6 +55,28 @@ Public Module Harness
     End Function
 
     ''' <summary>
+    ''' Writes a shortcut as Windows lays one out: the header (LinkFlags: an ID list and a LinkInfo
+    ''' block), a 4-byte ID list, and LinkInfo with the target's folder as LocalBasePath and its file
+    ''' name as CommonPathSuffix.
+    ''' </summary>
+    Public Sub WriteShortcut(ByVal path As String, ByVal target As String)
+        Dim base As String = Left(target, InStrRev(target, "\"))
+        Dim suffix As String = Mid(target, base.Length + 1)
+        Using w As New BinaryWriter(File.Create(path))
+            w.Write(&H4C)
+            w.Write(New Byte(15) {})
+            w.Write(3)
+            w.Write(New Byte(51) {})
+            w.Write(CShort(4))
+            w.Write(New Byte(3) {})
+            For Each value As Integer In New Integer() {30 + target.Length, 28, 1, 0, 28, 0, 29 + base.Length}
+                w.Write(value)
+            Next
+            w.Write(Text.Encoding.Default.GetBytes(base & vbNullChar & suffix & vbNullChar))
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Hands a WM_DEVICECHANGE to the window as Windows would, through Mono's own message call.
     ''' </summary>
     Public Sub SendDeviceChange(ByVal hwnd As IntPtr, ByVal wParam As Integer)

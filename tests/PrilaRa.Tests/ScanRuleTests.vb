@@ -36,4 +36,19 @@ Public Class ScanRuleTests
         Assert.IsFalse(FileExcepted("E:\tool.exe"))
         My.Settings.FileException.Clear()
     End Sub
+
+    ''' <summary>
+    ''' A shortcut alone on the drive is judged by its target: an executable is flagged, a document
+    ''' is not. AnalyzeLnk first lists the drive's root, "E:\" (a folder here).
+    ''' </summary>
+    <Test()> Public Sub AnalyzeLnkFlagsShortcutToExecutable()
+        IO.Directory.CreateDirectory("E:\")
+        WriteShortcut("E:\Photos.lnk", "C:\WINDOWS\system32\cmd.exe")
+        WriteShortcut("E:\Report.lnk", "C:\Docs\Report.doc")
+        ForceAction = False
+        Dim found As New Collection
+        AnalyzeLnk("E:\Photos.lnk", found)
+        AnalyzeLnk("E:\Report.lnk", found)
+        CollectionAssert.AreEqual(New String() {"E:\Photos.lnk"}, found)
+    End Sub
 End Class
