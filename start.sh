@@ -10,7 +10,7 @@ case "$1" in
 esac
 dotnet build -c Release -nologo -v q -clp:ErrorsOnly "$proj"
 source stubs/windows.sh
-trap 'kill $(jobs -p) 2>/dev/null' EXIT
+trap 'kill $(jobs -p) 2>/dev/null || true' EXIT
 # On a display of its own a system tray shows the icon, where trayer is installed.
 if [ -n "$WIN_OWN_DISPLAY" ] && command -v trayer >/dev/null; then
     trayer --edge top --align right --widthtype pixel --width 120 --heighttype pixel --height 24 >/dev/null 2>&1 &
