@@ -7,7 +7,7 @@ dotnet build -c Release -nologo -v q -clp:ErrorsOnly tests/ZallaNor.Tests
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 # A display of the tests' own, without a system tray: under one, Mono's tray icon may hang the exit.
 unset DISPLAY
-trap 'kill $(jobs -p) 2>/dev/null' EXIT
+trap 'kill $(jobs -p) 2>/dev/null || true' EXIT
 status=0
 for program in PrilaRa ZallaNor; do
     # Each program's tests start from the seeded registry and an empty home, in a new folder.
