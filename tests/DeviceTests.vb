@@ -1,3 +1,5 @@
+Imports System.Runtime.InteropServices
+
 Public Class DeviceTests
     ''' <summary>
     ''' A device removed: DoAction, reached through x1 on frmmain's window, has CheckPlugDevices
@@ -12,13 +14,38 @@ Public Class DeviceTests
                 IO.Directory.CreateDirectory("kk")
                 xDrive.Add("kk/", "k")
                 xDrive.Add("gg/", "g")
-                SendDeviceChange(main.Handle, &H8004)
+                SendDeviceChange(main.Handle, &H8004, IntPtr.Zero)
                 Assert.IsFalse(xDrive.Contains("g"))
                 Assert.IsTrue(xDrive.Contains("k"))
             Finally
                 xDrive.Clear()
             End Try
         End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Two volumes arriving in one message (E: and F: in the unit mask of a DEV_BROADCAST_VOLUME):
+    ''' the first is the drive taken. Off Windows there is no E: to look at after that: the failure
+    ''' goes, as on Windows, to the application's thread-exception handler.
+    ''' </summary>
+    <Test()> Public Sub ArrivalOfTwoVolumesTakesTheFirst()
+        Dim main As frmmain = StartProgram()
+        Dim volume As IntPtr = Marshal.AllocHGlobal(20)
+        Marshal.WriteInt32(volume, 4, 2)
+        Marshal.WriteInt32(volume, 12, &H30)
+        Dim out As IO.TextWriter = Console.Out
+        Dim seen As New IO.StringWriter
+        Dim noDrive As Threading.ThreadExceptionEventHandler = Sub(sender, e) Console.WriteLine(e.Exception.Message)
+        Console.SetOut(seen)
+        AddHandler Application.ThreadException, noDrive
+        Try
+            SendDeviceChange(main.Handle, &H8000, volume)
+        Finally
+            RemoveHandler Application.ThreadException, noDrive
+            Console.SetOut(out)
+            Marshal.FreeHGlobal(volume)
+        End Try
+        StringAssert.Contains("New Drive Found: E:\", seen.ToString)
     End Sub
 
     <Test()> Public Sub DeviceNotificationFollowsItsMenu()

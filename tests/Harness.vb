@@ -79,9 +79,34 @@ Public Module Harness
     ''' <summary>
     ''' Hands a WM_DEVICECHANGE to the window as Windows would, through Mono's own message call.
     ''' </summary>
-    Public Sub SendDeviceChange(ByVal hwnd As IntPtr, ByVal wParam As Integer)
+    Public Sub SendDeviceChange(ByVal hwnd As IntPtr, ByVal wParam As Integer, ByVal lParam As IntPtr)
         Dim xplat As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
         Dim send As MethodInfo = xplat.GetMethod("SendMessage", BindingFlags.NonPublic Or BindingFlags.Static, Nothing, New Type() {GetType(IntPtr), xplat.Assembly.GetType("System.Windows.Forms.Msg"), GetType(IntPtr), GetType(IntPtr)}, Nothing)
-        send.Invoke(Nothing, New Object() {hwnd, &H219, New IntPtr(wParam), IntPtr.Zero})
+        send.Invoke(Nothing, New Object() {hwnd, &H219, New IntPtr(wParam), lParam})
     End Sub
+
+    ''' <summary>
+    ''' Runs a body that shows message boxes and answers each with its default button, as a user
+    ''' would; returns how many were shown.
+    ''' </summary>
+    Public Function AnswerMessageBoxes(ByVal body As Action) As Integer
+        Dim shown As Integer = 0
+        Dim answer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler answer.Tick, Sub()
+            For Each box As Form In Application.OpenForms
+                If box.GetType.Name = "MessageBoxForm" Then
+                    shown += 1
+                    box.Close()
+                    Exit For
+                End If
+            Next
+        End Sub
+        answer.Start()
+        Try
+            body()
+        Finally
+            answer.Dispose()
+        End Try
+        Return shown
+    End Function
 End Module

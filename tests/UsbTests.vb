@@ -24,4 +24,27 @@ Public Class UsbTests
         f.cmdcancel.PerformClick()
         Thread.CurrentPrincipal = account
     End Sub
+
+    ''' <summary>
+    ''' Without an administrator's account each box is refused with a message and put back, so it
+    ''' shows what the system holds (USB storage on and writable, as the seed has it).
+    ''' </summary>
+    <Test()> Public Sub UsbBoxesGoBackForUser()
+        Dim main As frmmain = StartProgram()
+        Dim account As Security.Principal.IPrincipal = Thread.CurrentPrincipal
+        Thread.CurrentPrincipal = New GenericPrincipal(New GenericIdentity("user"), New String() {})
+        main.SettingsToolStripMenuItem.PerformClick()
+        Dim f As frmoption = My.Forms.frmoption
+        Try
+            Dim shown As Integer = AnswerMessageBoxes(Sub()
+                f.chkdisable.Checked = True
+                f.chkreadonly.Checked = True
+            End Sub)
+            Assert.AreEqual(2, shown)
+            Assert.IsFalse(f.chkdisable.Checked Or f.chkreadonly.Checked)
+        Finally
+            f.cmdcancel.PerformClick()
+            Thread.CurrentPrincipal = account
+        End Try
+    End Sub
 End Class

@@ -14,8 +14,12 @@ Module Immunity
 
         Dim Autofol As String = Dl & "Autorun.inf"
         ' A plain Autorun.inf file is removed so a folder of that name can replace it, while an
-        ' existing folder is left alone.
-        If (DataExists(Autofol)) And (Not (IsDir(Autofol))) Then My.Computer.FileSystem.DeleteFile(Autofol)
+        ' existing folder is left alone. Its read-only, hidden and system attributes are cleared
+        ' first, as the delete is refused on such a file.
+        If (DataExists(Autofol)) And (Not (IsDir(Autofol))) Then
+            SetAttr(Autofol, vbNormal)
+            My.Computer.FileSystem.DeleteFile(Autofol)
+        End If
         MkDir(Autofol)
         MakeReadMe(Autofol)
         MakeSequence(Autofol)

@@ -109,11 +109,13 @@ Public Class frmoption
     Private Sub chkdisable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkdisable.CheckedChanged
         Dim previc As Boolean
         previc = chkdisable.Checked
+        ' A box that shows the system's state (set by Load, or put back below) changes nothing.
+        If previc = Not MassStorageEnabled() Then Exit Sub
         If IsAdmin() = True Then
             EnableUSB(chkdisable.Checked = False)
         Else
             MsgBox("Please login as administrator disable USB mass storage.", MsgBoxStyle.Exclamation, "Privilege Required")
-            chkdisable.Checked = previc
+            chkdisable.Checked = Not previc
 
         End If
 
@@ -122,17 +124,17 @@ Public Class frmoption
     Private Sub chkreadonly_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkreadonly.CheckedChanged
         Dim previc As Boolean
         previc = chkreadonly.Checked
+        If previc = MassStorageReadOnly() Then Exit Sub
         If IsAdmin() = True Then
             ReadOnlyUSB(chkreadonly.Checked)
         Else
             MsgBox("Please login as administrator disable USB mass storage.", MsgBoxStyle.Exclamation, "Privilege Required")
-            chkreadonly.Checked = previc
+            chkreadonly.Checked = Not previc
         End If
     End Sub
 
     Private Sub cmdbrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdbrowse.Click
-        dlgbrowse.ShowDialog()
-        txtpath.Text = dlgbrowse.SelectedPath
+        If dlgbrowse.ShowDialog() = DialogResult.OK Then txtpath.Text = dlgbrowse.SelectedPath
     End Sub
 
     ''' <summary>
@@ -155,8 +157,7 @@ Public Class frmoption
             .FileName = ""
             .Title = "Select Virus Scanner"
             .Filter = "Application (*.exe,*.com,*.cmd)|*.exe;*.com;*.cmd"
-            .ShowDialog()
-            txtscanpath.Text = .FileName
+            If .ShowDialog() = DialogResult.OK Then txtscanpath.Text = .FileName
         End With
     End Sub
 

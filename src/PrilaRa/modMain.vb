@@ -101,7 +101,7 @@ Public Function RegisterWindowMessage( _
     Private Function GetDriveLetterFromMask(ByRef Unit As Integer) As Char
         Dim i As Integer
         For i = 0 To 25
-            If Unit = (2 ^ i) Then
+            If (Unit And CInt(2 ^ i)) <> 0 Then
                 Return (Chr(65 + i))
             End If
         Next i
@@ -229,7 +229,7 @@ Public Function RegisterWindowMessage( _
                     'If there’s no action set then skip the autoruns deletion
                     'And lock them, hopefully the will read this blank autorun.inf
                     'Because nothing happen if the file is locking by application/os
-                    LockFile(drive & "autorun.inf", CharIndex(Mid(drive, 1)))
+                    LockFile(drive & "autorun.inf", CharIndex(Mid(drive, 1, 1)))
                 End If
             End If
         Catch : End Try
@@ -322,10 +322,10 @@ Public Function RegisterWindowMessage( _
             ckey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\policies\Explorer\", True)
             Try
                 If c = True Then
-                    mkey.DeleteValue("NoDriveAutoRun")
-                    mkey.DeleteValue("NoDriveTypeAutoRun")
-                    ckey.DeleteValue("NoDriveAutoRun")
-                    ckey.DeleteValue("NoDriveTypeAutoRun")
+                    mkey.DeleteValue("NoDriveAutoRun", False)
+                    mkey.DeleteValue("NoDriveTypeAutoRun", False)
+                    ckey.DeleteValue("NoDriveAutoRun", False)
+                    ckey.DeleteValue("NoDriveTypeAutoRun", False)
 
                 Else
                     mkey.SetValue("NoDriveAutoRun", 255)
@@ -488,14 +488,16 @@ Public Function RegisterWindowMessage( _
             Dim Dr As Long = .Count
             Dim i As Integer
             Try
-                For i = 1 To Dr
+                ' UnlockFile removes the drive's entry, so it comes last, and counting down keeps
+                ' the entries not yet checked in their places.
+                For i = Dr To 1 Step -1
                     If Not My.Computer.FileSystem.DirectoryExists(.Item(i).ToString) Then
-                        UnlockFile(.Item(i).ToString, CharIndex(sLeft(.Item(i).ToString, 1)))
                         Try
                             UnlockBinFile(.Item(i).ToString, CharIndex(sLeft(.Item(i).ToString, 1)))
                         Catch ex As Exception
 
                         End Try
+                        UnlockFile(.Item(i).ToString, CharIndex(sLeft(.Item(i).ToString, 1)))
                     End If
                 Next
             Catch
@@ -565,11 +567,11 @@ Public Function RegisterWindowMessage( _
         If Not My.Settings.DeepSearch Then
             For Each lFile In My.Computer.FileSystem.GetFiles(drive, FileIO.SearchOption.SearchTopLevelOnly, "*.exe", "*.scr", "*.lnk", "*.com", "*.vbs", "*.cmd", "*.vmx", "*.pif", "*.bat", "*.js", "*.bpl", "*.cpl") 'Scanning for vulnerable files
                 lExt = GetExtension(lFile).ToLower
-                c = GetFileName(lFile)
+                c = GetFileName(lFile).ToLower
                 If lExt = "lnk" Then 'If it have extension LNK
                     AnalyzeLnk(lFile, o)
                 ElseIf (c = "ntdetect.com") Or (c = "autoexec.bat") Then 'If it have extension COM or named NTDETECT.COM
-                    If WinDrive() = drive Then
+                    If WinDrive() = drive.ToLower Then
                         Continue For
                     ElseIf (DirExists(drive & "windows") Or (DirExists(drive & "winnt"))) Then
                         If DirExists(drive & "windows\system32") Or DirExists(drive & "winnt\system32") Then
@@ -593,11 +595,11 @@ Public Function RegisterWindowMessage( _
         Else
             For Each lFile In ScanFilesRecursive(drive)
                 lExt = GetExtension(lFile).ToLower
-                c = GetFileName(lFile)
+                c = GetFileName(lFile).ToLower
                 If lExt = "lnk" Then 'If it have extension LNK
                     AnalyzeLnk(lFile, o)
                 ElseIf (c = "ntdetect.com") Or (c = "autoexec.bat") Then 'If it have extension COM or named NTDETECT.COM
-                    If WinDrive() = drive Then
+                    If WinDrive() = drive.ToLower Then
                         Continue For
                     ElseIf (DirExists(drive & "windows") Or (DirExists(drive & "winnt"))) Then
                         If DirExists(drive & "windows\system32") Or DirExists(drive & "winnt\system32") Then
@@ -737,7 +739,7 @@ L0:
     Public Function DuplicateFile(ByVal s1 As String) As Boolean 'Compare filenames
         Dim vFile, vDir, Ext1, lfn1, lfn2, lfn3 As String
         Dim FullFN As String = s1
-        vDir = sLeft(s1, 1) & ":\"
+        vDir = GetPath(s1)
         modMain.jLog("Look for duplicated filenames...")
         lfn2 = sLeft(s1, s1.Length - GetExtensionLength(s1) - 1)
         lfn1 = GetFileName(lfn2)
@@ -1077,7 +1079,7 @@ L0:
         End Try
     End Function
     Public Function MassStorageReadOnly() As Boolean
-        RegKey2 = Registry.LocalMachine.OpenSubKey(ReadAndWriteRegPath, True)
+        RegKey2 = Registry.LocalMachine.OpenSubKey(ReadAndWriteRegPath, False)
         Try
             tvalue = CInt(RegKey2.GetValue("WriteProtect"))
             If tvalue = 1 Then
@@ -1416,7 +1418,7 @@ L0:
             If Not IsURL(tpath) Then
                 If ValidPath(tpath) Then
                     If IsExecutable(tpath) Then
-                        If Not FileExcepted(GetFileName(iPath)) Then iFiles.Add(iPath)
+                        If Not FileExcepted(iPath) Then iFiles.Add(iPath)
                     Else
                         If HiddenData(tpath) Then
                             iFiles.Add(iPath)

@@ -14,8 +14,9 @@ Module Immunity
         End If
         Dim ai As String = Dl & "Autorun.inf"
         ' A plain autorun.inf file is deleted so a folder of the same name can be created in its
-        ' place.
+        ' place. Its attributes are cleared first, as the delete is refused on a read-only file.
         If DataExists(ai) And Not IsDir(ai) Then
+            SetAttr(ai, FileAttribute.Normal)
             My.Computer.FileSystem.DeleteFile(ai)
         End If
         MkDir(ai)
@@ -42,7 +43,7 @@ Module Immunity
     End Function
     Public Function CheckForImmunity(ByVal DLetter As String) As Boolean
         DLetter = Microsoft.VisualBasic.Left(DLetter, 3)
-        If DataExists(DLetter & "autorun.inf") And IsDir(DLetter & "autorun.inf") Then
+        If IsDir(DLetter & "autorun.inf") Then
             Return True
         End If
         If DataExists(DLetter & "autorun.inf\sig.frz") Then

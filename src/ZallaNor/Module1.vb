@@ -269,12 +269,11 @@ Module Module1
                     regkey2.SetValue("NoDriveAutoRun", &HFF)
                     regkey2.SetValue("NoDriveTypeAutoRun", &HFF)
                 Else
-                    ' DeleteValue raises an error for a missing value, and that stops the
-                    ' remaining deletes.
-                    regkey.DeleteValue("NoDriveAutoRun")
-                    regkey.DeleteValue("NoDriveTypeAutoRun")
-                    regkey2.DeleteValue("NoDriveAutoRun")
-                    regkey2.DeleteValue("NoDriveTypeAutoRun")
+                    ' A missing value is passed over, so the remaining deletes still run.
+                    regkey.DeleteValue("NoDriveAutoRun", False)
+                    regkey.DeleteValue("NoDriveTypeAutoRun", False)
+                    regkey2.DeleteValue("NoDriveAutoRun", False)
+                    regkey2.DeleteValue("NoDriveTypeAutoRun", False)
                 End If
             Catch
                 jLog("Error: " & Err.Description)
@@ -443,16 +442,17 @@ Module Module1
         Dim i As Integer
         Count = EntryClass.Count
         Try
-            For i = 1 To Count
+            For i = Count To 1 Step -1
                 ' A root that no longer exists means the volume was removed, so its handles are
-                ' closed.
+                ' closed. UnlockFile removes the drive's entry, so it comes last, and counting down
+                ' keeps the entries not yet checked in their places.
                 If Not My.Computer.FileSystem.DirectoryExists(EntryClass(i).ToString) Then
-                    UnlockFile(EntryClass(i).ToString, CharIndex(sLeft(EntryClass(i).ToString, 1)))
                     Try
                         UnlockBinFile(EntryClass(i).ToString, CharIndex(sLeft(EntryClass(i).ToString, 1)))
                     Catch ex As Exception
 
                     End Try
+                    UnlockFile(EntryClass(i).ToString, CharIndex(sLeft(EntryClass(i).ToString, 1)))
                 End If
             Next
         Catch
@@ -593,13 +593,14 @@ Module Module1
                 fgarbage.Add(thisfile)
             Else
                 Dim sPath As String = FollowShortcut(thisfile)
-                ' A local target is flagged only when executable. A web link is kept only when its
-                ' extension is "com". Every other URL target is flagged.
+                ' A local target is flagged only when executable; a shortcut with no file target
+                ' (a shell item) is not. A web link is kept only when its extension is "com". Every
+                ' other URL target is flagged.
                 If Not IsURL(sPath) Then
-                    If IsExecutable(sPath) Then
+                    If sPath <> "" AndAlso IsExecutable(sPath) Then
                         fgarbage.Add(thisfile)
                     End If
-                ElseIf LCase(GetExtension(sPath)) <> "com" Then
+                ElseIf LCase(Path.GetExtension(sPath)) <> ".com" Then
                     fgarbage.Add(thisfile)
                 End If
 
@@ -1086,7 +1087,7 @@ MyError:
         End Try
     End Function
     Function MassStorageReadOnly() As Boolean
-        RegKey2 = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(ReadAndWriteRegPath, True)
+        RegKey2 = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(ReadAndWriteRegPath, False)
         Try
             ' WriteProtect 1 means read-only. A missing key ends in the catch and counts as
             ' writable.

@@ -56,8 +56,8 @@ Public Class frmoption
         If cUnhide = True Then chkunhide.Checked = True Else chkunhide.Checked = False
         If cAction = iAction.iDelete Then optdelete.Checked = True Else If cAction = iAction.iFreeze Then optfreeze.Checked = True
         chkdisable.Checked = Not MassStorageEnabled()
-        ' Setting Checked here raises CheckedChanged if the value differs, which runs the
-        ' administrator check and ReadOnlyUSB.
+        ' Setting Checked here raises CheckedChanged if the value differs; the handler then finds
+        ' the box showing the system's state and changes nothing.
         chkreadonly.Checked = MassStorageReadOnly()
     End Sub
 
@@ -83,21 +83,24 @@ Public Class frmoption
 
     Private Sub chkdisable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkdisable.CheckedChanged
         Dim chk As Boolean = chkdisable.Checked
+        ' A box that shows the system's state (set by Load, or put back below) changes nothing.
+        If chk = Not MassStorageEnabled() Then Exit Sub
         If IsAdmin() = True Then
             EnableUSB(chkdisable.Checked = False)
         Else
             MsgBox("Please login as administrator disable USB mass storage.", MsgBoxStyle.Exclamation, "Privilege Required")
-            chkdisable.Checked = chk
+            chkdisable.Checked = Not chk
         End If
     End Sub
 
     Private Sub chkreadonly_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkreadonly.CheckedChanged
         Dim chk As Boolean = chkreadonly.Checked
+        If chk = MassStorageReadOnly() Then Exit Sub
         If IsAdmin() = True Then
             ReadOnlyUSB(chkreadonly.Checked)
         Else
             MsgBox("Please login as administrator disable USB mass storage.", MsgBoxStyle.Exclamation, "Privilege Required")
-            chkreadonly.Checked = chk
+            chkreadonly.Checked = Not chk
         End If
     End Sub
 

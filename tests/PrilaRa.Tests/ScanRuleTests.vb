@@ -50,5 +50,12 @@ Public Class ScanRuleTests
         AnalyzeLnk("E:\Photos.lnk", found)
         AnalyzeLnk("E:\Report.lnk", found)
         CollectionAssert.AreEqual(New String() {"E:\Photos.lnk"}, found)
+        ' An excepted shortcut (name and hash of its own file) is left.
+        My.Settings.MaxFileSize = 1
+        My.Settings.FileException.Add("photos.lnk|" & GetMD5("E:\Photos.lnk"))
+        found.Clear()
+        AnalyzeLnk("E:\Photos.lnk", found)
+        My.Settings.FileException.Clear()
+        Assert.AreEqual(0, found.Count)
     End Sub
 End Class

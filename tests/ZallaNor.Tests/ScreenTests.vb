@@ -3,18 +3,23 @@
 ''' </summary>
 Public Class ScreenTests
     ''' <summary>
-    ''' A drive with the signature file in its autorun.inf folder counts as immunized. "ab/" is a
-    ''' folder of the current one standing for a drive root.
+    ''' A drive whose autorun.inf is a folder, or holds the signature file, counts as immunized.
+    ''' "ab/" is a folder of the current one standing for a drive root; off Windows
+    ''' "ab/autorun.inf\sig.frz" is one file in it.
     ''' </summary>
     <Test()> Public Sub VaccinateShowsWhetherDriveIsImmunized()
         Dim main As frmmain = StartProgram()
         InNewFolder(Sub()
-            IO.Directory.CreateDirectory("ab/autorun.inf")
+            IO.Directory.CreateDirectory("ab")
             main.VaccinateDrivesToolStripMenuItem.PerformClick()
             Dim f As frmimmune = My.Forms.frmimmune
             f.cbodrv.SelectedIndex = f.cbodrv.Items.Add("ab/")
             Assert.AreEqual("Status: Not Immunized", f.lblstatus.Text)
             IO.File.WriteAllText("ab/autorun.inf\sig.frz", CreateRandomSequence)
+            f.cbodrv.SelectedIndex = f.cbodrv.Items.Add("ab/")
+            Assert.AreEqual("Status: Immunized", f.lblstatus.Text)
+            IO.File.Delete("ab/autorun.inf\sig.frz")
+            IO.Directory.CreateDirectory("ab/autorun.inf")
             f.cbodrv.SelectedIndex = f.cbodrv.Items.Add("ab/")
             Assert.AreEqual("Status: Immunized", f.lblstatus.Text)
             f.cmdcancel.PerformClick()
