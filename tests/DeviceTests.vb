@@ -33,19 +33,14 @@ Public Class DeviceTests
         Dim volume As IntPtr = Marshal.AllocHGlobal(20)
         Marshal.WriteInt32(volume, 4, 2)
         Marshal.WriteInt32(volume, 12, &H30)
-        Dim out As IO.TextWriter = Console.Out
-        Dim seen As New IO.StringWriter
         Dim noDrive As Threading.ThreadExceptionEventHandler = Sub(sender, e) Console.WriteLine(e.Exception.Message)
-        Console.SetOut(seen)
         AddHandler Application.ThreadException, noDrive
         Try
-            SendDeviceChange(main.Handle, &H8000, volume)
+            StringAssert.Contains("New Drive Found: E:\", ConsoleOutput(Sub() SendDeviceChange(main.Handle, &H8000, volume)))
         Finally
             RemoveHandler Application.ThreadException, noDrive
-            Console.SetOut(out)
             Marshal.FreeHGlobal(volume)
         End Try
-        StringAssert.Contains("New Drive Found: E:\", seen.ToString)
     End Sub
 
     <Test()> Public Sub DeviceNotificationFollowsItsMenu()

@@ -86,6 +86,21 @@ Public Module Harness
     End Sub
 
     ''' <summary>
+    ''' Runs a body and returns what the program wrote to the console (its log lines) meanwhile.
+    ''' </summary>
+    Public Function ConsoleOutput(ByVal body As Action) As String
+        Dim out As TextWriter = Console.Out
+        Dim seen As New StringWriter
+        Console.SetOut(seen)
+        Try
+            body()
+        Finally
+            Console.SetOut(out)
+        End Try
+        Return seen.ToString
+    End Function
+
+    ''' <summary>
     ''' Runs a body that shows message boxes and answers each with its default button, as a user
     ''' would; returns how many were shown.
     ''' </summary>

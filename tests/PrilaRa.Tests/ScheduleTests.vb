@@ -4,18 +4,16 @@ Public Class ScheduleTests
         My.Settings.SchedMinutes = minutes
         main.Timer1.Enabled = False
         GetType(frmmain).GetField("cTick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(main, 0)
-        Dim out As IO.TextWriter = Console.Out
-        Dim seen As New IO.StringWriter
-        Console.SetOut(seen)
         Try
-            For i As Integer = 1 To ticks
-                Raise(main.Timer1, "OnTick", EventArgs.Empty)
-            Next
+            Dim seen As String = ConsoleOutput(Sub()
+                For i As Integer = 1 To ticks
+                    Raise(main.Timer1, "OnTick", EventArgs.Empty)
+                Next
+            End Sub)
+            Return Split(seen, "Scheduled Memory Management Started").Length - 1
         Finally
-            Console.SetOut(out)
             main.Timer1.Enabled = True
         End Try
-        Return Split(seen.ToString, "Scheduled Memory Management Started").Length - 1
     End Function
 
     ''' <summary>
