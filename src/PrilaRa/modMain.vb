@@ -945,8 +945,8 @@ L0:
             Try
                 a(0) = Val(mkey.GetValue("NoDriveAutoRun", ""))
                 a(1) = Val(mkey.GetValue("NoDriveTypeAutoRun", ""))
-                a(2) = Val(mkey.GetValue("NoDriveAutoRun", ""))
-                a(3) = Val(mkey.GetValue("NoDriveTypeAutoRun", ""))
+                a(2) = Val(ckey.GetValue("NoDriveAutoRun", ""))
+                a(3) = Val(ckey.GetValue("NoDriveTypeAutoRun", ""))
                 If a(0) <> 0 Or a(1) <> 0 Or a(2) <> 0 Or a(3) <> 0 Then
                     Return False
                 Else

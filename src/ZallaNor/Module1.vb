@@ -952,8 +952,8 @@ MyError:
             Try
                 currrun(0) = Val(regkey.GetValue("NoDriveAutoRun", ""))
                 currrun(1) = Val(regkey.GetValue("NoDriveTypeAutoRun", ""))
-                currrun(2) = Val(regkey.GetValue("NoDriveAutoRun", ""))
-                currrun(3) = Val(regkey.GetValue("NoDriveTypeAutoRun", ""))
+                currrun(2) = Val(regkey2.GetValue("NoDriveAutoRun", ""))
+                currrun(3) = Val(regkey2.GetValue("NoDriveTypeAutoRun", ""))
                 ' Any nonzero policy value means autorun is off. Val("") is 0, so absent values
                 ' count as on.
                 If currrun(0) <> 0 Or currrun(1) <> 0 Or currrun(2) <> 0 Or currrun(3) <> 0 Then
