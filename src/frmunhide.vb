@@ -15,7 +15,7 @@ Public Class frmunhide
         EnableMenu()
     End Sub
 
-    Private Sub Form5_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmunhide_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         LoadDrive()
         DisableMenu()
         SetIcon(Me)

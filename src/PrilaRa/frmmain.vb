@@ -13,7 +13,7 @@ Partial Public Class frmmain
         jLog(" ", False)
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmmain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The form is borderless, minimized and kept off the taskbar. It stays hidden so only the
         ' tray icon is visible.
         Me.Visible = False

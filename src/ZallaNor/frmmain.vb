@@ -6,7 +6,7 @@ Public Class frmmain
         jLog("*******Session End********")
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmmain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With App()
             If .PrevInstance = True Then
                 MsgBox("ZallaNor is already running!", MsgBoxStyle.Exclamation, "Ralmerex")

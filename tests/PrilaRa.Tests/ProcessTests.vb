@@ -52,6 +52,6 @@ Public Class ProcessTests
             Threading.Thread.Sleep(100)
         Next
         StringAssert.Contains("Runtime Error", text)
-        StringAssert.Contains("at PrilaRa.frmmain.Form1_Load", text)
+        StringAssert.Contains("at PrilaRa.frmmain.frmmain_Load", text)
     End Sub
 End Class
