@@ -19,7 +19,7 @@ Public Class frmoption
             .UnHide = cUnhide
             .Immunity = cImmunity
             .LogData = wLog
-            .Action = CInt(Val(cAction))
+            .Action = cAction
             .LogPath = txtpath.Text
             .ForceAction = ForceAction
             .ScannerPath = txtscanpath.Text
@@ -107,29 +107,29 @@ Public Class frmoption
     End Sub
 
     Private Sub chkdisable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkdisable.CheckedChanged
-        Dim previc As Boolean
-        previc = chkdisable.Checked
+        Dim chk As Boolean
+        chk = chkdisable.Checked
         ' A box that shows the system's state (set by Load, or put back below) changes nothing.
-        If previc = Not MassStorageEnabled() Then Exit Sub
+        If chk = Not MassStorageEnabled() Then Exit Sub
         If IsAdmin() = True Then
             EnableUSB(chkdisable.Checked = False)
         Else
             MsgBox("Please login as administrator disable USB mass storage.", MsgBoxStyle.Exclamation, "Privilege Required")
-            chkdisable.Checked = Not previc
+            chkdisable.Checked = Not chk
 
         End If
 
     End Sub
 
     Private Sub chkreadonly_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkreadonly.CheckedChanged
-        Dim previc As Boolean
-        previc = chkreadonly.Checked
-        If previc = MassStorageReadOnly() Then Exit Sub
+        Dim chk As Boolean
+        chk = chkreadonly.Checked
+        If chk = MassStorageReadOnly() Then Exit Sub
         If IsAdmin() = True Then
             ReadOnlyUSB(chkreadonly.Checked)
         Else
             MsgBox("Please login as administrator disable USB mass storage.", MsgBoxStyle.Exclamation, "Privilege Required")
-            chkreadonly.Checked = Not previc
+            chkreadonly.Checked = Not chk
         End If
     End Sub
 
@@ -210,13 +210,13 @@ Fault:
     End Sub
 
     Sub SaveExFiles()
-        Dim i As Long
+        Dim i As Integer
         My.Settings.FileException.Clear()
         Console.WriteLine("Saving Exception List")
         For i = 0 To lstexcept.Items.Count - 1
             ' Writes the two lists back together by index, so lsthash must have at least as many
             ' items as lstexcept.
-            My.Settings.FileException.Add(lstexcept.Items.Item(CInt(i)).ToString & "|" & lsthash.Items.Item(CInt(i)).ToString)
+            My.Settings.FileException.Add(lstexcept.Items.Item(i).ToString & "|" & lsthash.Items.Item(i).ToString)
         Next
         My.Settings.Save()
     End Sub
@@ -253,14 +253,14 @@ Fault:
     End Sub
 
     Private Sub cmdremove_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdremove.Click
-        Dim selstr As Long
-        selstr = lstexcept.SelectedIndex
-        If selstr < 0 Then Exit Sub
-        lstexcept.Items.RemoveAt(CInt(selstr))
+        Dim selected As Integer
+        selected = lstexcept.SelectedIndex
+        If selected < 0 Then Exit Sub
+        lstexcept.Items.RemoveAt(selected)
         ' Errors are ignored here so a shorter lsthash cannot stop the removal. When both lists
         ' have the entry, they stay aligned.
         On Error Resume Next
-        lsthash.Items.RemoveAt(CInt(selstr))
+        lsthash.Items.RemoveAt(selected)
     End Sub
 
     Private Sub trkmin_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles trkmin.Scroll
