@@ -391,29 +391,29 @@ Public Function RegisterWindowMessage( _
         Try
             pAttrib = GetAttr(path)
             Select Case pAttrib
-                Case 2
+                Case vbHidden
                     Return True
-                Case 3
+                Case vbHidden + vbReadOnly
                     Return True
-                Case 6
+                Case vbHidden + vbSystem
                     Return True
-                Case 7
+                Case vbHidden + vbSystem + vbReadOnly
                     Return True
-                Case 18
+                Case vbHidden + vbDirectory
                     Return True
-                Case 19
+                Case vbHidden + vbDirectory + vbReadOnly
                     Return True
-                Case 22
+                Case vbHidden + vbSystem + vbDirectory
                     Return True
-                Case 23
+                Case vbHidden + vbSystem + vbDirectory + vbReadOnly
                     Return True
-                Case 34
+                Case vbHidden + vbArchive
                     Return True
-                Case 35
+                Case vbHidden + vbArchive + vbReadOnly
                     Return True
-                Case 38
+                Case vbHidden + vbSystem + vbArchive
                     Return True
-                Case 39
+                Case vbHidden + vbSystem + vbArchive + vbReadOnly
                     Return True
             End Select
             If modMain.IsDir(path) Then
