@@ -368,7 +368,6 @@ Public Function RegisterWindowMessage( _
 #End Region
 #Region "File Extension"
     Public Function IsExecutable(ByVal path As String) As Boolean 'Check executable files
-        Dim drv As String = Mid(path, 1, 1) & ":\"
         Dim fExt As String = GetExtension(path)
 
         If fExt = "exe" Then Return True
@@ -736,18 +735,16 @@ L0:
     End Function
 #End Region
 #Region "Duplicate file checking"
-    Public Function DuplicateFile(ByVal s1 As String) As Boolean 'Compare filenames
-        Dim vFile, vDir, Ext1, lfn1, lfn2, lfn3 As String
-        Dim FullFN As String = s1
-        vDir = GetPath(s1)
+    Public Function DuplicateFile(ByVal FullFN As String) As Boolean 'Compare filenames
+        Dim vFile, vDir, Ext1, lfn1, lfn2 As String
+        vDir = GetPath(FullFN)
         modMain.jLog("Look for duplicated filenames...")
-        lfn2 = sLeft(s1, s1.Length - GetExtensionLength(s1) - 1)
+        lfn2 = sLeft(FullFN, FullFN.Length - GetExtensionLength(FullFN) - 1)
         lfn1 = GetFileName(lfn2)
         For Each vFile In My.Computer.FileSystem.GetFiles(vDir, FileIO.SearchOption.SearchTopLevelOnly, lfn1 & ".*") 'Get file based on the wildcard
             If LCase(vFile) <> LCase(FullFN) Then
-                lfn3 = lfn1
                 lfn2 = GetFileName(sLeft(vFile, vFile.Length - GetExtensionLength(vFile) - 1))
-                If lfn3.ToLower = lfn2.ToLower Then 'File is matched
+                If lfn1.ToLower = lfn2.ToLower Then 'File is matched
                     If Not IsExecutable(vFile) Then
                         If HiddenData(vFile) Then 'The data is hidden, so probably the data can be infected 
                             'Add to the hidden list, and then return true if the original data is not executable file
@@ -756,10 +753,10 @@ L0:
                         Else
                             Ext1 = LCase(GetExtension(FullFN))
                             If Ext1 = "lnk" Then
-                                Return True 'FullSFN is likely a worm that impersonates a
+                                Return True 'FullFN is likely a worm that impersonates a
                                 'document, photo, video or other files.
                             ElseIf Ext1 = "exe" Or Ext1 = "scr" Then
-                                'FullSFN is a screensaver. If an icon seems same we assume
+                                'FullFN is a screensaver. If an icon seems same we assume
                                 'that it is an infection.
                                 If SameIcon(FullFN, vFile) Then
                                     Return True
@@ -793,9 +790,9 @@ L0:
 #End Region
 #Region "String Checker and Inspector"
     Public Function IsURL(ByVal path As String) As Boolean 'Check URL
-        Dim smv As Long
-        smv = InStr(path, "://")
-        If smv <> 0 Then
+        Dim pos As Long
+        pos = InStr(path, "://")
+        If pos <> 0 Then
             Return True
         Else
             Return False
@@ -810,10 +807,10 @@ L0:
     End Function
     Public Sub UnhideFiles()
         If cUnhide = True Then
-            Dim smv As Long
-            For smv = 0 To xHidden.Count
+            Dim i As Long
+            For i = 0 To xHidden.Count
                 Try
-                    SetAttr(xHidden.Item(smv).ToString, vbNormal)
+                    SetAttr(xHidden.Item(i).ToString, vbNormal)
                 Catch
 
                 End Try
@@ -1024,8 +1021,8 @@ L0:
 #End Region
 #Region "PictureToIcon"
     Public Function PictureToIcon(ByVal pic As Bitmap) As System.Drawing.Icon
-        Dim hicon As New IntPtr
-        hicon = (pic).GetHicon
+        Dim hicon As IntPtr
+        hicon = pic.GetHicon
         PictureToIcon = System.Drawing.Icon.FromHandle(hicon)
     End Function
 #End Region
@@ -1298,10 +1295,8 @@ L0:
     End Function
     Public Function ExtractIcon(ByVal iPath As String) As Bitmap
         Dim ic As Icon
-        Dim cbk As Bitmap.GetThumbnailImageAbort
         ic = System.Drawing.Icon.ExtractAssociatedIcon(iPath)
-        Dim r As IntPtr
-        Return ic.ToBitmap.GetThumbnailImage(16, 16, cbk, r)
+        Return ic.ToBitmap.GetThumbnailImage(16, 16, Nothing, IntPtr.Zero)
     End Function
     <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)> _
     Private Structure SHFILEINFO
@@ -1322,10 +1317,8 @@ L0:
     ''' </summary>
     Public Function AssocIcon(ByVal ext As String) As Bitmap
         Dim shinfo As New SHFILEINFO
-        Dim cbk As Bitmap.GetThumbnailImageAbort
-        Dim r As IntPtr
         SHGetFileInfo(ext, FILE_ATTRIBUTE_NORMAL, shinfo, Marshal.SizeOf(shinfo), SHGFI_ICON Or SHGFI_SMALLICON Or SHGFI_USEFILEATTRIBUTES)
-        AssocIcon = Icon.FromHandle(shinfo.hIcon).ToBitmap.GetThumbnailImage(16, 16, cbk, r)
+        AssocIcon = Icon.FromHandle(shinfo.hIcon).ToBitmap.GetThumbnailImage(16, 16, Nothing, IntPtr.Zero)
         DestroyIcon(shinfo.hIcon)
     End Function
     Public Sub AnalyzeFile(ByVal iPath As String, ByRef iFiles As Collection)
@@ -1485,8 +1478,8 @@ L0:
     End Function
 #End Region
 #Region "String Inspection"
-    Public Function ValidChar(ByVal str) As String
-        Dim p As String = Asc(str)
+    Public Function ValidChar(ByVal str) As Boolean
+        Dim p As Integer = Asc(str)
         If str = "_" Then Return False
         If p >= 48 And p <= 57 Then
             Return True
