@@ -229,10 +229,10 @@ Module Module1
         Return Len(fi.Extension) - 1
     End Function
     Public Function GetFileName(ByVal path As String) As String
-        Dim fname As Long
+        Dim mypos As Long
         ' InStrRev returns 0 when there is no backslash, so the whole string is returned.
-        fname = InStrRev(path, "\") + 1
-        Return Mid(path, fname)
+        mypos = InStrRev(path, "\") + 1
+        Return Mid(path, mypos)
     End Function
     Public Function GetExtension(ByVal path As String) As String
         Dim fi As IO.FileInfo
@@ -318,9 +318,7 @@ Module Module1
     Public QueryCancelAutoPlay As Int32 = 0
 
     Public Function IsExecutable(ByVal path As String) As Boolean
-        Dim drive As String = Mid(path, 1, 1) & ":\"
         Dim ext As String = GetExtension(path)
-        Dim fname As String = Left(path, Len(path) - (GetExtensionLength(path) + 1))
         If ext = "exe" Then
             Return True
         ElseIf ext = "scr" Then
@@ -437,27 +435,23 @@ Module Module1
             jLog("No Locked Devices found")
             Exit Sub
         End If
-        Dim EntryClass As Collection = xDrive
-        Dim Count As Long
         Dim i As Integer
-        Count = EntryClass.Count
         Try
-            For i = Count To 1 Step -1
+            For i = xDrive.Count To 1 Step -1
                 ' A root that no longer exists means the volume was removed, so its handles are
                 ' closed. UnlockFile removes the drive's entry, so it comes last, and counting down
                 ' keeps the entries not yet checked in their places.
-                If Not My.Computer.FileSystem.DirectoryExists(EntryClass(i).ToString) Then
+                If Not My.Computer.FileSystem.DirectoryExists(xDrive(i).ToString) Then
                     Try
-                        UnlockBinFile(EntryClass(i).ToString, CharIndex(sLeft(EntryClass(i).ToString, 1)))
+                        UnlockBinFile(xDrive(i).ToString, CharIndex(sLeft(xDrive(i).ToString, 1)))
                     Catch ex As Exception
 
                     End Try
-                    UnlockFile(EntryClass(i).ToString, CharIndex(sLeft(EntryClass(i).ToString, 1)))
+                    UnlockFile(xDrive(i).ToString, CharIndex(sLeft(xDrive(i).ToString, 1)))
                 End If
             Next
         Catch
         End Try
-        EntryClass = Nothing
         jLog("Checking Devices Completed!")
     End Sub
     Public Sub LockBinFile(ByVal ipath As String, ByVal index As Integer)
@@ -498,7 +492,6 @@ Module Module1
         ' FixFile would unhide paths from an earlier drive.
         xHidden.Clear()
         jLog("HiddenList cleared")
-        Dim data As Boolean, fcheck As Boolean
         Try
             ' ScanData passes Not cAuto. In automatic mode LookAutorun has already dealt with
             ' autorun.inf, so it is left out here.
@@ -506,19 +499,17 @@ Module Module1
                 For Each thisfile In My.Computer.FileSystem.GetFiles(drive, Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly, "autorun.*")
                     If GetExtension(thisfile) = "inf" Then
                         fgarbage.Add(thisfile)
-                        fcheck = IsFileLock(thisfile)
                         ' The inf may still be held by our own exclusive lock from LookAutorun. It
                         ' is released so the ini reader can open it, then locked again once the
                         ' target is known.
-                        If fcheck = True Then
+                        If IsFileLock(thisfile) Then
                             UnlockFile(thisfile, CharIndex(Left(drive, 1)))
                             fname = LocateBinary(thisfile)
                             LockFile(thisfile, CharIndex(Left(drive, 1)))
                         Else
                             fname = LocateBinary(thisfile)
                         End If
-                        data = DataExists(fname)
-                        If data Then fgarbage.Add(fname)
+                        If DataExists(fname) Then fgarbage.Add(fname)
                     Else
                         If IsExecutable(thisfile) Then
                             fgarbage.Add(thisfile)
@@ -695,34 +686,34 @@ Module Module1
     Public Function LocateBinary(ByVal ipath As String) As String
         ' Any error while reading or resolving returns an empty string.
         On Error GoTo MyError
-        Dim i As String
+        Dim op As String
         Dim ini As New ini(ipath)
-        Dim s(6) As String
+        Dim t As String
         ' Keys are tried in this order and the first non-empty one wins. Arguments after the
         ' program name stay in the string, so such a path usually fails the existence check made
         ' by callers.
-        s(0) = ini.GetString("autorun", "open", "")
-        i = s(0)
-        s(1) = ini.GetString("autorun", "shell", "")
-        If i = "" Then i = s(1)
-        s(4) = ini.GetString("autorun", "shell\open", "")
-        If i = "" Then i = s(4)
-        s(5) = ini.GetString("autorun", "shell\open\command", "")
-        If i = "" Then i = s(5)
-        s(3) = ini.GetString("autorun", "shell\command\open", "")
-        If i = "" Then i = s(3)
-        s(2) = ini.GetString("autorun", "shell\verb\command", "")
-        If i = "" Then i = s(2)
-        If i.Length = 0 Then Return ""
+        t = ini.GetString("autorun", "open", "")
+        op = t
+        t = ini.GetString("autorun", "shell", "")
+        If op = "" Then op = t
+        t = ini.GetString("autorun", "shell\open", "")
+        If op = "" Then op = t
+        t = ini.GetString("autorun", "shell\open\command", "")
+        If op = "" Then op = t
+        t = ini.GetString("autorun", "shell\command\open", "")
+        If op = "" Then op = t
+        t = ini.GetString("autorun", "shell\verb\command", "")
+        If op = "" Then op = t
+        If op.Length = 0 Then Return ""
         ' A bare name is taken from the root, so "run.exe" becomes "E:\run.exe". A value with a
         ' backslash gets only "E:" prepended, so "\bin\run.exe" becomes "E:\bin\run.exe".
-        If InStr(i, "\") = 0 Then
-            i = Left(ipath, 3) & i
+        If InStr(op, "\") = 0 Then
+            op = Left(ipath, 3) & op
         Else
-            i = Left(ipath, 2) & i
+            op = Left(ipath, 2) & op
         End If
         Dim root As String = Path.GetFullPath(Left(ipath, 3))
-        Dim full As String = Path.GetFullPath(i)
+        Dim full As String = Path.GetFullPath(op)
         ' GetFullPath resolves any ".." segments, so a target that climbs out of the scanned
         ' drive's root comes back empty and later deletes or renames stay on that drive.
         If Not full.StartsWith(root, StringComparison.OrdinalIgnoreCase) Then Return ""
@@ -731,13 +722,12 @@ MyError:
         Return ""
     End Function
 
-    Public Function DuplicateFile(ByVal s1 As String) As Boolean
-        Dim main As String = s1
-        Dim drive As String = sLeft(s1, 1) & ":\"
+    Public Function DuplicateFile(ByVal main As String) As Boolean
+        Dim drive As String = sLeft(main, 1) & ":\"
         jLog("Look for duplicated filenames...")
         Dim fname As String
         ' Strips the extension and its dot: "E:\Docs.lnk" becomes "E:\Docs" and then "Docs".
-        fname = GetFileName(sLeft(s1, s1.Length - GetExtensionLength(s1) - 1))
+        fname = GetFileName(sLeft(main, main.Length - GetExtensionLength(main) - 1))
         ' A prefix match, so "Docs*" also finds "Docs2.txt". The first non-executable item other
         ' than the file itself decides the result. If none qualifies, the result stays False.
         For Each s2 In My.Computer.FileSystem.GetFiles(drive, FileIO.SearchOption.SearchTopLevelOnly, fname & "*")
@@ -1032,10 +1022,9 @@ MyError:
     End Sub
 
     Function PictureToIcon(ByVal pic As Bitmap) As Icon
-        Dim BT As Bitmap, jic As IntPtr
-        BT = pic
-        jic = BT.GetHicon
-        PictureToIcon = Icon.FromHandle(jic)
+        Dim hicon As IntPtr
+        hicon = pic.GetHicon
+        PictureToIcon = Icon.FromHandle(hicon)
     End Function
     Public Sub WriteLog(ByVal d As String)
         If DataExists(App.Path & "\Activity.log") Then
@@ -1048,7 +1037,7 @@ MyError:
         Dim logfile As New FileStream(App.Path & "\Activity.log", FileMode.Append)
         Dim sw As New StreamWriter(logfile)
         Try
-            sw.WriteLine(d.ToString)
+            sw.WriteLine(d)
         Catch
             jLog("Error Occured: " & Err.Description)
         End Try
