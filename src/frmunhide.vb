@@ -31,9 +31,7 @@ Public Class frmunhide
         Next
     End Sub
     Function ListAllDrives() As String()
-        Dim drv() As String
-        drv = IO.Directory.GetLogicalDrives
-        Return drv
+        Return IO.Directory.GetLogicalDrives
     End Function
     Sub ListData(ByVal drive As String)
         lvfiles.Items.Clear()

@@ -43,7 +43,7 @@ Err:
         ' A missing SIG file or one of the wrong length leads to the prompt, and answering No
         ' falls through to Err and returns False.
         If ValidSigFile(Dl & "autorun.inf\SIG.frz") = False Then
-            Dim MsgResult As String = MsgBox("The SIG file has been modified." & vbNewLine & "Ralmerex may not be able to De-Immunize it" & vbNewLine & "Do you still want to give a try?" & vbNewLine & "Success isn't guranteed", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo)
+            Dim MsgResult As MsgBoxResult = MsgBox("The SIG file has been modified." & vbNewLine & "Ralmerex may not be able to De-Immunize it" & vbNewLine & "Do you still want to give a try?" & vbNewLine & "Success isn't guranteed", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo)
             If MsgResult = vbYes Then
                 Return DeleteImmunity(Dl)
             End If

@@ -30,10 +30,10 @@ Module Immunity
     End Function
     Public Function CancelImmunization(ByVal Dl As String) As Boolean
         Dl = Microsoft.VisualBasic.Left(Dl, 3)
-        Dim Ch As String
+        Dim MsgResult As MsgBoxResult
         If Not ValidSigFile(Dl & "autorun.inf\SIG.frz") Then
-            Ch = MsgBox("The SIG file has been modified." & vbCrLf & "Ralmerex may not be able to DE-Immunize it" & vbCrLf & "Do you still want to give a try?" & vbCrLf & "Success isn't guranteed", MsgBoxStyle.Exclamation + vbYesNo)
-            If Ch = MsgBoxResult.Yes Then
+            MsgResult = MsgBox("The SIG file has been modified." & vbCrLf & "Ralmerex may not be able to DE-Immunize it" & vbCrLf & "Do you still want to give a try?" & vbCrLf & "Success isn't guranteed", MsgBoxStyle.Exclamation + vbYesNo)
+            If MsgResult = MsgBoxResult.Yes Then
                 Return DeleteImmunity(Dl)
             End If
         Else
@@ -64,18 +64,18 @@ Module Immunity
         T(3) = "D"
         T(4) = "E"
         T(5) = "F"
-        Dim n1, n2, n3, n5 As Long
-        Dim n4 As Long
+        Dim n1, n2, n3, n4 As Long
+        Dim number As Long
         Randomize()
         ' Int(Rnd() * 6) gives 0 to 5, so only T(0) to T(5) are ever used.
         n1 = Int(Rnd() * 6)
         n2 = Int(Rnd() * 6)
         n3 = Int(Rnd() * 6)
-        n5 = Int(Rnd() * 6)
-        n4 = Int(Rnd() * 100000000)
+        n4 = Int(Rnd() * 6)
+        number = Int(Rnd() * 100000000)
         ' Always 13 characters: four letters, a dash and eight zero-padded digits, such as
         ' "ABCD-00012345".
-        Return T(n1) & T(n2) & T(n3) & T(n5) & "-" & Format(n4, "00000000")
+        Return T(n1) & T(n2) & T(n3) & T(n4) & "-" & Format(number, "00000000")
     End Function
     Function ValidSigFile(ByVal path As String) As Boolean
         If Not DataExists(path) Then Return False
