@@ -2,7 +2,7 @@ Imports System.Security.Cryptography
 Imports System.Text
 
 ''' <summary>
-''' A job that only a process of its own shows: PrilaRa.exe beside the tests, run by mono with the
+''' What only a process of its own shows: PrilaRa.exe beside the tests, run by mono with the
 ''' user settings that Mono keeps for that file.
 ''' </summary>
 Public Class ProcessTests
