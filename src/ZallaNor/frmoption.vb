@@ -2,12 +2,12 @@ Namespace ZallaNor
 Public Class frmoption
 
     Private Sub cmdok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdok.Click
-        cAuto = optauto.Checked()
-        cImmunity = chkimmune.Checked()
-        cUnhide = chkunhide.Checked()
-        wLog = chkwrite.Checked()
+        cAuto = optauto.Checked
+        cImmunity = chkimmune.Checked
+        cUnhide = chkunhide.Checked
+        wLog = chkwrite.Checked
         ' When neither delete nor freeze is checked, cAction keeps its earlier value.
-        If optdelete.Checked() = True Then cAction = iAction.iDelete Else If optfreeze.Checked() = True Then cAction = iAction.iFreeze
+        If optdelete.Checked = True Then cAction = iAction.iDelete Else If optfreeze.Checked = True Then cAction = iAction.iFreeze
         ' Startup registration is applied at once and is not written through SaveSettings; Load
         ' reads it back with OnStart.
         AddToStart(chkstart.Checked)
